@@ -1,0 +1,28 @@
+''' <summary>
+''' Each button stores its choice as a string in Tag, then hides the form.
+''' </summary>
+Public Class formMismatches
+
+    Private Sub buttonMatches_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonMatches.Click
+        Me.Tag = "MATCHES"
+        Me.Hide()
+    End Sub
+
+    Private Sub buttonMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonMerge.Click
+        Me.Tag = "MERGE"
+        Me.Hide()
+    End Sub
+
+    Private Sub buttonAllConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAllConfig.Click
+        Me.Tag = "ALLCONFIG"
+        Me.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' Closing by the title bar sets no Tag, so Tag keeps any earlier value or Nothing.
+    ''' </summary>
+    Private Sub buttonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonCancel.Click
+        Me.Tag = "CANCEL"
+        Me.Hide()
+    End Sub
+End Class

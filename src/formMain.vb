@@ -672,6 +672,7 @@ Public Class formMain
                     ' The GoTo acts as a "continue" for the outer loop. It skips the failure line
                     ' once a match is found.
                     If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                        singleDeviceConfig.ResourceString = singleDeviceHardware.ResourceString
                         GoTo SameSlot
                     End If
                 Next
@@ -702,7 +703,7 @@ SameSlot2:
 
             'Perform an action based on the comparison
             If (failureMessage2 = "" And failureMessage = "") Then
-                gDeviceCollection = currentHardwareCollection
+                gDeviceCollection = configFileColleciton
                 CreateUserInterface()
                 EnableApplyButtons()
                 'Open and reset every instrument

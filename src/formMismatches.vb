@@ -1,21 +1,22 @@
 ''' <summary>
-''' Each button stores its choice as a string in Tag, then hides the form.
+''' Each button stores its choice as a string in Tag, then closes the dialog, which hides it and
+''' ends ShowDialog with the owner enabled again (Hide alone leaves the owner disabled under Mono).
 ''' </summary>
 Public Class formMismatches
 
     Private Sub buttonMatches_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonMatches.Click
         Me.Tag = "MATCHES"
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub buttonMerge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonMerge.Click
         Me.Tag = "MERGE"
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub buttonAllConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAllConfig.Click
         Me.Tag = "ALLCONFIG"
-        Me.Hide()
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -23,6 +24,6 @@ Public Class formMismatches
     ''' </summary>
     Private Sub buttonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonCancel.Click
         Me.Tag = "CANCEL"
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

@@ -59,6 +59,16 @@ Public Class FormDriver
         End While
     End Sub
 
+    ''' <summary>
+    ''' Clicks an item of a column menu, as a mouse click on the open menu does: Mono's PerformClick
+    ''' raises no ItemClicked, and its grid opens no column menu.
+    ''' </summary>
+    Public Shared Sub ClickMenuItem(ByVal menu As ContextMenuStrip, ByVal text As String)
+        Dim item = menu.Items.Cast(Of ToolStripItem)().First(Function(candidate) candidate.Text = text)
+        GetType(ToolStrip).GetMethod("OnItemClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(menu, {New ToolStripItemClickedEventArgs(item)})
+    End Sub
+
     ''' <summary>Reads a private field of a Mono Windows Forms dialog.</summary>
     Private Shared Function Field(ByVal owner As Object, ByVal name As String) As Object
         Dim type = owner.GetType()

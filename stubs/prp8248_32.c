@@ -36,6 +36,12 @@ static int present_cards(int *chassis, int *slot)
     return count;
 }
 
+/* The resource string of the card in chassis and slot, as getResourceString gives and init takes. */
+static void resource_name(char *name, size_t size, int chassis, int slot)
+{
+    snprintf(name, size, "PXI%d::%d::INSTR", chassis, slot);
+}
+
 static int open_session(int chassis, int slot)
 {
     if (session_count >= MAX_SESSIONS)
@@ -104,7 +110,7 @@ int pr8248_getResourceString(int vi, char *rsrcString)
     session_t *card = find(vi);
     if (!card)
         return -1;
-    sprintf(rsrcString, "PXI%d::%d::INSTR", card->chassis, card->slot);
+    resource_name(rsrcString, 64, card->chassis, card->slot);
     return 0;
 }
 
@@ -134,7 +140,7 @@ int pr8248_init(const char *resourceString, int idQuery, int reset, int *sesn)
     (void)idQuery;
     (void)reset;
     for (i = 0; resourceString && i < count; i++) {
-        snprintf(name, sizeof name, "PXI%d::%d::INSTR", chassis[i], slot[i]);
+        resource_name(name, sizeof name, chassis[i], slot[i]);
         if (strcmp(name, resourceString) == 0) {
             *sesn = open_session(chassis[i], slot[i]);
             return *sesn ? 0 : -1;

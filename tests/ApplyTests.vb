@@ -25,9 +25,7 @@ Public Class ApplyTests
             driver.Form.buttonGetInstruments.PerformClick()
             driver.Form.comboGlobalShunt.SelectedItem = "Positive"
             For tabIndex = 0 To 1
-                For row = 0 To 3
-                    Assert.AreEqual("Positive", driver.Grid(tabIndex).Item("Shunt", row).Value)
-                Next
+                CollectionAssert.AreEqual({"Positive", "Positive", "Positive", "Positive"}, FormDriver.Column(driver.Grid(tabIndex), "Shunt"))
             Next
             Assert.AreEqual(8, driver.Sent("pr8248_setAnalogChannelShuntCalPolarity").Count(Function(line) line.EndsWith(" 2")))
             driver.Form.comboGlobalCal.SelectedItem = "-5 V"

@@ -5,10 +5,6 @@
 <TestFixture, Apartment(Threading.ApartmentState.STA)>
 Public Class EditTests
 
-    Private Shared Function Column(ByVal grid As DataGridView, ByVal name As String) As Object()
-        Return Enumerable.Range(0, grid.RowCount).Select(Function(row) grid.Item(name, row).Value).ToArray()
-    End Function
-
     <Test>
     Public Sub ColumnMenuItemGoesIntoEveryRowWithASelectedCell()
         Using driver As New FormDriver("0:3")
@@ -19,8 +15,8 @@ Public Class EditTests
             grid.Item("Gain", 0).Selected = True
             grid.Item("Name", 2).Selected = True
             FormDriver.ClickMenuItem(driver.Form.contextMenuFilter, "1 kHz")
-            CollectionAssert.AreEqual({"1 kHz", "Bypass", "1 kHz", "Bypass"}, Column(grid, "Filter"))
-            CollectionAssert.AreEqual({"1", "1", "1", "1"}, Column(grid, "Gain"))
+            CollectionAssert.AreEqual({"1 kHz", "Bypass", "1 kHz", "Bypass"}, FormDriver.Column(grid, "Filter"))
+            CollectionAssert.AreEqual({"1", "1", "1", "1"}, FormDriver.Column(grid, "Gain"))
         End Using
     End Sub
 
@@ -36,18 +32,18 @@ Public Class EditTests
         grid.ClearSelection()
         grid.Item("Number", 1).Selected = True
         item.PerformClick()
-        CollectionAssert.AreEqual({"1", "2", "3", "4"}, Column(grid, "Number"))
-        CollectionAssert.AreEqual({"Channel 1", "Strain", "Channel 3", "Channel 4"}, Column(grid, "Name"))
-        CollectionAssert.AreEqual({"10", "10", "10", "10"}, Column(grid, "Gain"))
-        CollectionAssert.AreEqual({"Negative", "Negative", "Negative", "Negative"}, Column(grid, "Shunt"))
-        CollectionAssert.AreEqual({"12", "12", "12", "12"}, Column(grid, "Balance"))
+        CollectionAssert.AreEqual({"1", "2", "3", "4"}, FormDriver.Column(grid, "Number"))
+        CollectionAssert.AreEqual({"Channel 1", "Strain", "Channel 3", "Channel 4"}, FormDriver.Column(grid, "Name"))
+        CollectionAssert.AreEqual({"10", "10", "10", "10"}, FormDriver.Column(grid, "Gain"))
+        CollectionAssert.AreEqual({"Negative", "Negative", "Negative", "Negative"}, FormDriver.Column(grid, "Shunt"))
+        CollectionAssert.AreEqual({"12", "12", "12", "12"}, FormDriver.Column(grid, "Balance"))
     End Sub
 
     <Test>
     Public Sub ApplyToAllChannelsOnThisInstrumentCopiesTheSelectedRow()
         Using driver As New FormDriver("0:3 0:5")
             CopyRowTwo(driver, driver.Form.ApplyToAllChannelsToolStripMenuItem)
-            CollectionAssert.AreEqual({"1", "1", "1", "1"}, Column(driver.Grid(1), "Gain"))
+            CollectionAssert.AreEqual({"1", "1", "1", "1"}, FormDriver.Column(driver.Grid(1), "Gain"))
         End Using
     End Sub
 
@@ -55,8 +51,8 @@ Public Class EditTests
     Public Sub ApplyToAllChannelsOnAllInstrumentsCopiesTheSelectedRow()
         Using driver As New FormDriver("0:3 0:5")
             CopyRowTwo(driver, driver.Form.ApplyToAllInstrumentToolStripMenuItem)
-            CollectionAssert.AreEqual({"10", "10", "10", "10"}, Column(driver.Grid(1), "Gain"))
-            CollectionAssert.AreEqual({"Channel 1", "Channel 2", "Channel 3", "Channel 4"}, Column(driver.Grid(1), "Name"))
+            CollectionAssert.AreEqual({"10", "10", "10", "10"}, FormDriver.Column(driver.Grid(1), "Gain"))
+            CollectionAssert.AreEqual({"Channel 1", "Channel 2", "Channel 3", "Channel 4"}, FormDriver.Column(driver.Grid(1), "Name"))
         End Using
     End Sub
 
@@ -81,7 +77,7 @@ Public Class EditTests
                             "Multiple channels are selected, please select only one channel",
                             "No Channel selected, use first column for selection"}
             CollectionAssert.AreEqual(expected.Concat(expected), driver.Messages)
-            CollectionAssert.AreEqual({"1", "10", "1", "1"}, Column(grid, "Gain"))
+            CollectionAssert.AreEqual({"1", "10", "1", "1"}, FormDriver.Column(grid, "Gain"))
         End Using
     End Sub
 

@@ -50,6 +50,11 @@ Public Class FormDriver
         Return TabControl(tabIndex, "channelGrid")
     End Function
 
+    ''' <summary>The values of one column of a grid, row by row.</summary>
+    Public Shared Function Column(ByVal grid As DataGridView, ByVal name As String) As Object()
+        Return Enumerable.Range(0, grid.RowCount).Select(Function(row) grid.Item(name, row).Value).ToArray()
+    End Function
+
     ''' <summary>Lets the form's timers run for the given time.</summary>
     Public Shared Sub Pump(ByVal milliseconds As Integer)
         Dim watch = Diagnostics.Stopwatch.StartNew()

@@ -29,10 +29,12 @@ Public Class formMain
             If (proceed = False) Then
                 Exit Sub
             End If
-            ' Closed before a new collection is built. The old device objects are not reused.
+            ' Closed before a new collection is built. The old device objects are not reused, and
+            ' the apply controls stay disabled until a new collection is opened.
             For Each single8248AU As device8248AU In gDeviceCollection
                 single8248AU.CloseDevice()
             Next
+            DisableApplyButtons()
         End If
 
         'Get a new set of devices and populates the tabs
@@ -703,6 +705,7 @@ SameSlot2:
 
             'Perform an action based on the comparison
             If (failureMessage2 = "" And failureMessage = "") Then
+                If (configFileColleciton.Count = 0) Then GoTo NoDevices
                 gDeviceCollection = configFileColleciton
                 CreateUserInterface()
                 EnableApplyButtons()
@@ -745,6 +748,7 @@ SameSlot2:
                                 End If
                             Next
                         Next
+                        If (outputConfig.Count = 0) Then GoTo NoDevices
                         gDeviceCollection = outputConfig
                         CreateUserInterface()
                         EnableApplyButtons()
@@ -785,6 +789,7 @@ SameSlot2:
 AlreadyAdded:
                             'do nothing as it is already in
                         Next
+                        If (outputConfig.Count = 0) Then GoTo NoDevices
                         gDeviceCollection = outputConfig
                         CreateUserInterface()
                         EnableApplyButtons()
@@ -797,22 +802,45 @@ AlreadyAdded:
                     ' Shows every file entry, but none is opened. The apply controls are disabled
                     ' because there may be no hardware behind some tabs.
                     Case "ALLCONFIG"
+                        If (configFileColleciton.Count = 0) Then GoTo NoDevices
                         gDeviceCollection = configFileColleciton
                         CreateUserInterface()
                         DisableApplyButtons()
 
                         gTabControl.SelectTab(0)
                     Case "CANCEL"
-                        'Do nothing
+                        'Keep the configuration on screen
+                        OpenShownDevicesAgain()
                         Exit Sub
                     Case Else
-                        'Do nothing
+                        'Keep the configuration on screen
+                        OpenShownDevicesAgain()
                         Exit Sub
                 End Select
             End If
+        Else
+            OpenShownDevicesAgain()
+            Exit Sub
         End If
         gActiveConfiguration = True
         configStatus = configStatus
+        Exit Sub
+NoDevices:
+        'Nothing to show, so the configuration on screen stays
+        MessageBox.Show("No devices were located", "No Devices", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        OpenShownDevicesAgain()
+    End Sub
+
+    ''' <summary>
+    ''' File > Open closes the devices on screen before it reads a file. When it then shows nothing
+    ''' new, they are opened again. Disabled apply controls mean they were never opened.
+    ''' </summary>
+    Private Sub OpenShownDevicesAgain()
+        If (buttonApply.Enabled) Then
+            For Each single8248AU As device8248AU In gDeviceCollection
+                single8248AU.OpenDeviceByResourceString()
+            Next
+        End If
     End Sub
 
 
@@ -841,6 +869,7 @@ AlreadyAdded:
             tab = Me.Controls.Find("MainTabControl", True)(0)
             If (tab IsNot Nothing) Then
                 panelMain.Controls.Remove(tab)
+                tab.Dispose()
             End If
         Catch
             'Nothing needs to be done
@@ -988,7 +1017,7 @@ AlreadyAdded:
             comboSrc.Location = New Point(132, 87)
             comboSrc.Name = "CalibratorSourceComboBox"
             comboSrc.DropDownStyle = ComboBoxStyle.DropDownList
-            comboSrc.MaxDropDownItems = instrument8248au.CalibratorSelections.Length
+            comboSrc.MaxDropDownItems = instrument8248au.CalibratorSourceSelections.Length
             comboSrc.Size = New Size(93, 21)
             Dim selection2 As String
             For Each selection2 In instrument8248au.CalibratorSourceSelections
@@ -1647,13 +1676,14 @@ InsertedTab:
         Dim buffer1() As Byte
         Dim InstName As String
         ReDim buffer1(1000)
+        gDemoMode = False
         Try
             errorStatus = pr8248_autoConnectToAll(DeviceList, _
                                                   DeviceListSize, numberOfInstruments)
         Catch excep
             MessageBox.Show("Exception: " & excep.Message.ToString & vbCrLf & "Could not communicate with 8248 devices" & vbCrLf & "Entering demo mode", "No Devices", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' gDemoMode is only ever set to True in the shown code. After one failure, this and
-            ' later calls skip the session reads.
+            ' Each call starts out of demo mode, so a later call that reaches the driver reads
+            ' the sessions again.
             gDemoMode = True
         End Try
 

@@ -247,33 +247,41 @@ Public Class device8248AU
             ' cc is item cc - 1. This relies on item order matching PhysicalChannelNumber, as
             ' built in the constructor.
             For cc = 1 To NUMBER_OF_CHANNELS_ON_INSTRUMENT
-                status = pr8248_setAnalogChannelBridgeConfiguration(gSession, cc, gChannelCollection(cc - 1).BridgeCompletionParameterSetting)
-                status = pr8248_setAnalogChannelInputVoltageRange(gSession, cc, gChannelCollection(cc - 1).GainParameterSetting)
-                status = pr8248_setAnalogChannelFilter(gSession, cc, gChannelCollection(cc - 1).FilterParameterSetting)
-                status = pr8248_setAnalogChannelExcitationType(gSession, cc, gChannelCollection(cc - 1).ExcitationTypeParameterSetting)
-                status = pr8248_setAnalogChannelShuntCalPolarity(gSession, cc, gChannelCollection(cc - 1).ShuntCalParameterSetting)
-                status = pr8248_setAnalogChannelMux(gSession, cc, gChannelCollection(cc - 1).MuxParameterSetting)
-                status = pr8248_setAnalogChannelBufferSource(gSession, cc, gChannelCollection(cc - 1).BufferParameterSetting)
-                status = pr8248_setAnalogChannelExcitationSense(gSession, cc, gChannelCollection(cc - 1).ExcitationSenseParameterSetting)
-                status = pr8248_setAnalogChannelExcitation(gSession, cc, gChannelCollection(cc - 1).ExcitationSetting)
+                status = status Or pr8248_setAnalogChannelBridgeConfiguration(gSession, cc, gChannelCollection(cc - 1).BridgeCompletionParameterSetting)
+                status = status Or pr8248_setAnalogChannelInputVoltageRange(gSession, cc, gChannelCollection(cc - 1).GainParameterSetting)
+                status = status Or pr8248_setAnalogChannelFilter(gSession, cc, gChannelCollection(cc - 1).FilterParameterSetting)
+                status = status Or pr8248_setAnalogChannelExcitationType(gSession, cc, gChannelCollection(cc - 1).ExcitationTypeParameterSetting)
+                status = status Or pr8248_setAnalogChannelShuntCalPolarity(gSession, cc, gChannelCollection(cc - 1).ShuntCalParameterSetting)
+                status = status Or pr8248_setAnalogChannelMux(gSession, cc, gChannelCollection(cc - 1).MuxParameterSetting)
+                status = status Or pr8248_setAnalogChannelBufferSource(gSession, cc, gChannelCollection(cc - 1).BufferParameterSetting)
+                status = status Or pr8248_setAnalogChannelExcitationSense(gSession, cc, gChannelCollection(cc - 1).ExcitationSenseParameterSetting)
+                status = status Or pr8248_setAnalogChannelExcitation(gSession, cc, gChannelCollection(cc - 1).ExcitationSetting)
 
                 ' A balance of exactly 0.0 turns balancing off. The value is still written
                 ' either way, so the driver always holds the current number.
                 If gChannelCollection(cc - 1).BridgeBalanceSetting <> 0.0 Then
-                    status = pr8248_setAnalogChannelBridgeBalanceEnable(gSession, cc, True)
+                    status = status Or pr8248_setAnalogChannelBridgeBalanceEnable(gSession, cc, True)
                 Else
-                    status = pr8248_setAnalogChannelBridgeBalanceEnable(gSession, cc, False)
+                    status = status Or pr8248_setAnalogChannelBridgeBalanceEnable(gSession, cc, False)
                 End If
-                status = pr8248_setAnalogChannelBridgeBalanceValue(gSession, cc, gChannelCollection(cc - 1).BridgeBalanceSetting)
+                status = status Or pr8248_setAnalogChannelBridgeBalanceValue(gSession, cc, gChannelCollection(cc - 1).BridgeBalanceSetting)
 
             Next cc
 
             ' The calibrator is set once per card, after all four channels. Both properties
             ' throw if the stored strings are not valid selections.
-            status = pr8248_setCalibratorVoltage(gSession, CalibratorParameterSetting)
-            status = pr8248_setCalibrationSource(gSession, CalibratorSourceParameterSetting)
-        End If
+            status = status Or pr8248_setCalibratorVoltage(gSession, CalibratorParameterSetting)
+            status = status Or pr8248_setCalibrationSource(gSession, CalibratorSourceParameterSetting)
 
+            ' Every status is kept, so one nonzero status from any call above shows a message
+            ' box and returns False.
+            If status Then
+                MessageBox.Show("Status error in setting the instrument", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                SetSettingsToHardware = False
+                Exit Function
+            End If
+        End If
+        SetSettingsToHardware = True
     End Function
 
     Public Function OpenDeviceByResourceString() As Boolean
@@ -459,7 +467,7 @@ Public Class deviceCollection8248AU
                     writer.WriteEndElement()
 
                     writer.WriteStartElement("ExcitationSetting")
-                    writer.WriteString(amplifierChannel.ExcitationSetting)
+                    writer.WriteString(XmlConvert.ToString(amplifierChannel.ExcitationSetting))
                     writer.WriteEndElement()
 
                     writer.WriteStartElement("ExcitationSense")
@@ -483,8 +491,9 @@ Public Class deviceCollection8248AU
                     writer.WriteEndElement()
 
                     writer.WriteStartElement("BridgeBalance")
-                    ' The channel's BridgeBalanceSetting is read back with Val on load.
-                    writer.WriteString(amplifierChannel.BridgeBalanceSetting)
+                    ' Numbers are written with a point whatever the culture, because Val reads
+                    ' them back on load.
+                    writer.WriteString(XmlConvert.ToString(amplifierChannel.BridgeBalanceSetting))
                     writer.WriteEndElement()
 
                     writer.WriteEndElement()

@@ -43,7 +43,7 @@ Public Class DeviceTests
             Dim d As New device8248AU With {.Chassis = "1", .Slot = slot, .Name = "Bench " & slot, .Model = "8248AU", .CalibratorSetting = "-2 V", .CalibratorSourceSetting = "External"}
             d.ChannelCollection(2).Gain = "200"
             d.ChannelCollection(2).ExcitationSetting = 2.5
-            d.ChannelCollection(2).BridgeBalanceSetting = 100
+            d.ChannelCollection(2).BridgeBalanceSetting = 100.5
             d.ChannelCollection(3).Name = "Last " & slot
             devices.Add(d)
         Next
@@ -51,7 +51,8 @@ Public Class DeviceTests
         Return File.ReadAllText(fileName)
     End Function
 
-    <Test>
+    ''' <summary>Saved where the culture writes a decimal comma, and read back.</summary>
+    <Test, SetCulture("de-DE")>
     Public Sub ReadConfigurationReadsASavedFile()
         Dim fileName = Path.GetTempFileName()
         SavedFile(fileName)
@@ -63,7 +64,7 @@ Public Class DeviceTests
         Assert.AreEqual({"1", "8", "Bench 8", "-2 V", "External"}, {d.Chassis, d.Slot, d.Name, d.CalibratorSetting, d.CalibratorSourceSetting})
         Assert.AreEqual({"200", "Last 8"}, {d.ChannelCollection(2).Gain, d.ChannelCollection(3).Name})
         Assert.AreEqual(2.5, d.ChannelCollection(2).ExcitationSetting)
-        Assert.AreEqual(100, d.ChannelCollection(2).BridgeBalanceSetting)
+        Assert.AreEqual(100.5, d.ChannelCollection(2).BridgeBalanceSetting)
         Assert.AreEqual("1", d.ChannelCollection(3).Gain)
     End Sub
 

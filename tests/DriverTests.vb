@@ -60,6 +60,18 @@ Public Class DriverTests
     End Sub
 
     <Test>
+    Public Sub SetSettingsToHardwareSaysWhetherTheCardTookThem()
+        Using driver As New FormDriver("0:3")
+            Dim card As New device8248AU With {.ResourceString = "PXI0::3::INSTR"}
+            Assert.IsTrue(card.OpenDeviceByResourceString())
+            Assert.IsTrue(card.SetSettingsToHardware())
+            card.CloseDevice()
+            Assert.IsFalse(card.SetSettingsToHardware())
+            CollectionAssert.AreEqual({"Status error in setting the instrument"}, driver.Messages)
+        End Using
+    End Sub
+
+    <Test>
     Public Sub ExcitationMonitorShowsFailForAnAlarmedChannelAndOffStopsIt()
         Using driver As New FormDriver("0:3 0:5", "0:5:2")
             driver.Form.buttonGetInstruments.PerformClick()

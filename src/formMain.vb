@@ -17,7 +17,7 @@ Public Class formMain
     'gGrid is used to store a reference to the current channel grid as the user selects tabs
     Dim gGrid As DataGridView
     Dim gDemoMode As Boolean = False
-    Dim gHardwAReMatchesConfiguration As Boolean = False
+    Dim gHardwareMatchesConfiguration As Boolean = False
 
     Private Sub buttonGetInstruments_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonGetInstruments.Click
         'This routine called to find and open all 8248 device and display them on the left of the screen as separate tabs.
@@ -133,10 +133,10 @@ Public Class formMain
         Dim gain As String
         Dim mux As String
         Dim filter As String
-        Dim expType As String
-        Dim expValue As String
+        Dim excType As String
+        Dim excValue As String
         Dim sense As String
-        Dim compled As String
+        Dim completion As String
         Dim balance As String
         Dim shuntCal As String
         Dim buffer As String
@@ -146,10 +146,10 @@ Public Class formMain
         gain = grid.Item("Gain", row).Value
         mux = grid.Item("Mux", row).Value
         filter = grid.Item("Filter", row).Value
-        expType = grid.Item("ExcType", row).Value
-        expValue = grid.Item("ExcValue", row).Value
+        excType = grid.Item("ExcType", row).Value
+        excValue = grid.Item("ExcValue", row).Value
         sense = grid.Item("Sense", row).Value
-        compled = grid.Item("Completion", row).Value
+        completion = grid.Item("Completion", row).Value
         balance = grid.Item("Balance", row).Value
         shuntCal = grid.Item("Shunt", row).Value
         buffer = grid.Item("Buffer", row).Value
@@ -160,10 +160,10 @@ Public Class formMain
                 grid.Item("Gain", r).Value = gain
                 grid.Item("Mux", r).Value = mux
                 grid.Item("Filter", r).Value = filter
-                grid.Item("ExcType", r).Value = expType
-                grid.Item("ExcValue", r).Value = expValue
+                grid.Item("ExcType", r).Value = excType
+                grid.Item("ExcValue", r).Value = excValue
                 grid.Item("Sense", r).Value = sense
-                grid.Item("Completion", r).Value = compled
+                grid.Item("Completion", r).Value = completion
                 grid.Item("Balance", r).Value = balance
                 grid.Item("Shunt", r).Value = shuntCal
                 grid.Item("Buffer", r).Value = buffer
@@ -213,10 +213,10 @@ Public Class formMain
         Dim gain As String
         Dim mux As String
         Dim filter As String
-        Dim expType As String
-        Dim expValue As String
+        Dim excType As String
+        Dim excValue As String
         Dim sense As String
-        Dim compled As String
+        Dim completion As String
         Dim balance As String
         Dim shuntCal As String
         Dim buffer As String
@@ -224,10 +224,10 @@ Public Class formMain
         gain = grid.Item("Gain", row).Value
         mux = grid.Item("Mux", row).Value
         filter = grid.Item("Filter", row).Value
-        expType = grid.Item("ExcType", row).Value
-        expValue = grid.Item("ExcValue", row).Value
+        excType = grid.Item("ExcType", row).Value
+        excValue = grid.Item("ExcValue", row).Value
         sense = grid.Item("Sense", row).Value
-        compled = grid.Item("Completion", row).Value
+        completion = grid.Item("Completion", row).Value
         balance = grid.Item("Balance", row).Value
         shuntCal = grid.Item("Shunt", row).Value
         buffer = grid.Item("Buffer", row).Value
@@ -237,10 +237,10 @@ Public Class formMain
                 grid.Item("Gain", r).Value = gain
                 grid.Item("Mux", r).Value = mux
                 grid.Item("Filter", r).Value = filter
-                grid.Item("ExcType", r).Value = expType
-                grid.Item("ExcValue", r).Value = expValue
+                grid.Item("ExcType", r).Value = excType
+                grid.Item("ExcValue", r).Value = excValue
                 grid.Item("Sense", r).Value = sense
-                grid.Item("Completion", r).Value = compled
+                grid.Item("Completion", r).Value = completion
                 grid.Item("Balance", r).Value = balance
                 grid.Item("Shunt", r).Value = shuntCal
                 grid.Item("Buffer", r).Value = buffer
@@ -267,10 +267,10 @@ Public Class formMain
                     otherGrid.Item("Gain", r).Value = gain
                     otherGrid.Item("Mux", r).Value = mux
                     otherGrid.Item("Filter", r).Value = filter
-                    otherGrid.Item("ExcType", r).Value = expType
-                    otherGrid.Item("ExcValue", r).Value = expValue
+                    otherGrid.Item("ExcType", r).Value = excType
+                    otherGrid.Item("ExcValue", r).Value = excValue
                     otherGrid.Item("Sense", r).Value = sense
-                    otherGrid.Item("Completion", r).Value = compled
+                    otherGrid.Item("Completion", r).Value = completion
                     otherGrid.Item("Balance", r).Value = balance
                     otherGrid.Item("Shunt", r).Value = shuntCal
                     otherGrid.Item("Buffer", r).Value = buffer
@@ -538,7 +538,7 @@ Public Class formMain
         valuStr = 1
     End Sub
 
-    Private Sub GridCallValueChangedEventHandler(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+    Private Sub GridCellValueChangedEventHandler(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
         Dim valuStr As Integer
         valuStr = 1
     End Sub
@@ -655,8 +655,8 @@ Public Class formMain
             'if they DO NOT match gather user input to determine outcome
 
 
-            Dim configFileColleciton As New deviceCollection8248AU
-            configStatus = configFileColleciton.ReadConfiguration(filename)
+            Dim configFileCollection As New deviceCollection8248AU
+            configStatus = configFileCollection.ReadConfiguration(filename)
 
             'Get the currently connected hardware
             Dim currentHardwareCollection As New deviceCollection8248AU
@@ -665,7 +665,7 @@ Public Class formMain
             'Perform a comparison
 
             'Check that all of the configuration file info are represented in the hardware collection
-            For Each singleDeviceConfig As device8248AU In configFileColleciton
+            For Each singleDeviceConfig As device8248AU In configFileCollection
                 slot1 = singleDeviceConfig.Chassis()
                 slot2 = singleDeviceConfig.Slot()
                 For Each singleDeviceHardware As device8248AU In currentHardwareCollection
@@ -689,7 +689,7 @@ SameSlot:
             For Each singleDeviceHardware As device8248AU In currentHardwareCollection
                 hardwareChassis = singleDeviceHardware.Chassis()
                 hardwareSlot = singleDeviceHardware.Slot()
-                For Each singleDeviceConfig As device8248AU In configFileColleciton
+                For Each singleDeviceConfig As device8248AU In configFileCollection
                     slot1 = singleDeviceConfig.Chassis()
                     slot2 = singleDeviceConfig.Slot()
                     If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
@@ -705,8 +705,8 @@ SameSlot2:
 
             'Perform an action based on the comparison
             If (failureMessage2 = "" And failureMessage = "") Then
-                If (configFileColleciton.Count = 0) Then GoTo NoDevices
-                gDeviceCollection = configFileColleciton
+                If (configFileCollection.Count = 0) Then GoTo NoDevices
+                gDeviceCollection = configFileCollection
                 CreateUserInterface()
                 EnableApplyButtons()
                 'Open and reset every instrument
@@ -737,7 +737,7 @@ SameSlot2:
                     ' the same slot would be added twice.
                     Case "MATCHES"
                         Dim outputConfig As New deviceCollection8248AU
-                        For Each device1 In configFileColleciton
+                        For Each device1 In configFileCollection
                             slot1 = device1.Chassis()
                             slot2 = device1.Slot()
                             For Each device2 In currentHardwareCollection
@@ -764,7 +764,7 @@ SameSlot2:
                         'Place all config file settings and then place the hardwarecollection setting that do not appear 
                         'in the config file
                         Dim outputConfig As New deviceCollection8248AU
-                        For Each device1 In configFileColleciton
+                        For Each device1 In configFileCollection
                             slot1 = device1.Chassis()
                             slot2 = device1.Slot()
                             For Each device2 In currentHardwareCollection
@@ -778,7 +778,7 @@ SameSlot2:
                         For Each device2 In currentHardwareCollection
                             hardwareChassis = device2.Chassis()
                             hardwareSlot = device2.Slot()
-                            For Each device1 In configFileColleciton
+                            For Each device1 In configFileCollection
                                 slot1 = device1.Chassis()
                                 slot2 = device1.Slot()
                                 If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
@@ -802,8 +802,8 @@ AlreadyAdded:
                     ' Shows every file entry, but none is opened. The apply controls are disabled
                     ' because there may be no hardware behind some tabs.
                     Case "ALLCONFIG"
-                        If (configFileColleciton.Count = 0) Then GoTo NoDevices
-                        gDeviceCollection = configFileColleciton
+                        If (configFileCollection.Count = 0) Then GoTo NoDevices
+                        gDeviceCollection = configFileCollection
                         CreateUserInterface()
                         DisableApplyButtons()
 
@@ -1071,7 +1071,7 @@ NoDevices:
             grid.Name = "channelGrid"
             AddHandler grid.CurrentCellChanged, AddressOf GridClickEventHandler
             AddHandler grid.CellEndEdit, AddressOf GridCellEditEndEventHandler
-            AddHandler grid.CellValueChanged, AddressOf GridCallValueChangedEventHandler
+            AddHandler grid.CellValueChanged, AddressOf GridCellValueChangedEventHandler
             AddHandler grid.EditingControlShowing, AddressOf GridEditingControlShowingEventHandler
             Dim columnChannel As New DataGridViewTextBoxColumn
             columnChannel.Name = "Number"

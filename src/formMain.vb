@@ -533,7 +533,7 @@ Public Class formMain
 
     End Sub
 
-    Private Sub GridClickEventHandler(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub GridCurrentCellChangedEventHandler(ByVal sender As Object, ByVal e As EventArgs)
         Dim valuStr As Integer
         valuStr = 1
     End Sub
@@ -548,7 +548,7 @@ Public Class formMain
         valuStr = 1
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonApply.Click
+    Private Sub buttonApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonApply.Click
         ApplyAllSettings()
     End Sub
 
@@ -558,11 +558,11 @@ Public Class formMain
             ' The grid reuses its combo editing control, so this handler runs again for the same
             ' control. Removing the handler before adding it keeps exactly one subscription and
             ' stops the handler firing several times per change.
-            RemoveHandler cb.SelectionChangeCommitted, AddressOf ComboBox_SelectedIndexChanged
-            AddHandler cb.SelectionChangeCommitted, AddressOf ComboBox_SelectedIndexChanged
+            RemoveHandler cb.SelectionChangeCommitted, AddressOf ComboBox_SelectionChangeCommitted
+            AddHandler cb.SelectionChangeCommitted, AddressOf ComboBox_SelectionChangeCommitted
         End If
     End Sub
-    Private Sub ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ComboBox_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs)
         'Combobox has changed
         Dim valuStr As Integer
         valuStr = 1
@@ -574,22 +574,22 @@ Public Class formMain
             'Copy all user selections from the UI to the Device Objects
             CopyUserInterfaceSettingsToDevices()
             'Apply the Device Object settings of the selected tab to the hardware
-            Dim sameTab As Integer
+            Dim correctInstrument As Integer
             Dim activeTabIndex As Integer
             Dim selectedTab As Object
             selectedTab = gTabControl.SelectedTab
-            sameTab = 0
+            correctInstrument = 0
             For Each singleDevice As device8248AU In gDeviceCollection
                 ' Same slot-to-device lookup as CopyUserInterfaceSettingsToDevices. The selected
                 ' tab's Tag must match a device's Slot.
                 If (singleDevice.Slot = Val(selectedTab.Tag)) Then
                     Exit For
                 Else
-                    sameTab = sameTab + 1
+                    correctInstrument = correctInstrument + 1
                 End If
             Next
             activeTabIndex = gTabControl.SelectedIndex
-            Dim single8248AU As device8248AU = gDeviceCollection(sameTab)
+            Dim single8248AU As device8248AU = gDeviceCollection(correctInstrument)
             single8248AU.SetSettingsToHardware()
         End If
     End Sub
@@ -607,9 +607,9 @@ Public Class formMain
         Dim getNewConfig As Boolean
         Dim instrumentMerge As Boolean = False
         Dim device1 As device8248AU
-        Dim slot1 As Integer
+        Dim configChassis As Integer
         Dim device2 As device8248AU
-        Dim slot2 As Integer
+        Dim configSlot As Integer
         Dim hardwareChassis As Integer
         Dim hardwareSlot As Integer
         Dim failureMessage As String = ""
@@ -666,14 +666,14 @@ Public Class formMain
 
             'Check that all of the configuration file info are represented in the hardware collection
             For Each singleDeviceConfig As device8248AU In configFileCollection
-                slot1 = singleDeviceConfig.Chassis()
-                slot2 = singleDeviceConfig.Slot()
+                configChassis = singleDeviceConfig.Chassis()
+                configSlot = singleDeviceConfig.Slot()
                 For Each singleDeviceHardware As device8248AU In currentHardwareCollection
                     hardwareChassis = singleDeviceHardware.Chassis()
                     hardwareSlot = singleDeviceHardware.Slot()
                     ' The GoTo acts as a "continue" for the outer loop. It skips the failure line
                     ' once a match is found.
-                    If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                    If (hardwareChassis = configChassis And hardwareSlot = configSlot) Then
                         singleDeviceConfig.ResourceString = singleDeviceHardware.ResourceString
                         GoTo SameSlot
                     End If
@@ -681,7 +681,7 @@ Public Class formMain
                 If (failureMessage = "") Then
                     failureMessage = "Configuration File to Hardware Comparison..."
                 End If
-                failureMessage = failureMessage & vbCrLf & "Configuration file: Chassis(" & slot1.ToString & ") Slot(" & slot2.ToString & ") not located in hardware"
+                failureMessage = failureMessage & vbCrLf & "Configuration file: Chassis(" & configChassis.ToString & ") Slot(" & configSlot.ToString & ") not located in hardware"
 SameSlot:
             Next
 
@@ -690,9 +690,9 @@ SameSlot:
                 hardwareChassis = singleDeviceHardware.Chassis()
                 hardwareSlot = singleDeviceHardware.Slot()
                 For Each singleDeviceConfig As device8248AU In configFileCollection
-                    slot1 = singleDeviceConfig.Chassis()
-                    slot2 = singleDeviceConfig.Slot()
-                    If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                    configChassis = singleDeviceConfig.Chassis()
+                    configSlot = singleDeviceConfig.Slot()
+                    If (hardwareChassis = configChassis And hardwareSlot = configSlot) Then
                         GoTo SameSlot2
                     End If
                 Next
@@ -738,12 +738,12 @@ SameSlot2:
                     Case "MATCHES"
                         Dim outputConfig As New deviceCollection8248AU
                         For Each device1 In configFileCollection
-                            slot1 = device1.Chassis()
-                            slot2 = device1.Slot()
+                            configChassis = device1.Chassis()
+                            configSlot = device1.Slot()
                             For Each device2 In currentHardwareCollection
                                 hardwareChassis = device2.Chassis()
                                 hardwareSlot = device2.Slot()
-                                If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                                If (hardwareChassis = configChassis And hardwareSlot = configSlot) Then
                                     outputConfig.Add(device1)
                                 End If
                             Next
@@ -765,12 +765,12 @@ SameSlot2:
                         'in the config file
                         Dim outputConfig As New deviceCollection8248AU
                         For Each device1 In configFileCollection
-                            slot1 = device1.Chassis()
-                            slot2 = device1.Slot()
+                            configChassis = device1.Chassis()
+                            configSlot = device1.Slot()
                             For Each device2 In currentHardwareCollection
                                 hardwareChassis = device2.Chassis()
                                 hardwareSlot = device2.Slot()
-                                If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                                If (hardwareChassis = configChassis And hardwareSlot = configSlot) Then
                                     outputConfig.Add(device1)
                                 End If
                             Next
@@ -779,9 +779,9 @@ SameSlot2:
                             hardwareChassis = device2.Chassis()
                             hardwareSlot = device2.Slot()
                             For Each device1 In configFileCollection
-                                slot1 = device1.Chassis()
-                                slot2 = device1.Slot()
-                                If (hardwareChassis = slot1 And hardwareSlot = slot2) Then
+                                configChassis = device1.Chassis()
+                                configSlot = device1.Slot()
+                                If (hardwareChassis = configChassis And hardwareSlot = configSlot) Then
                                     GoTo AlreadyAdded
                                 End If
                             Next
@@ -857,8 +857,8 @@ NoDevices:
         Dim miscWidth As Integer
         miscWidth = 25
 
-        Dim panelLayoutY_size As Integer
-        panelLayoutY_size = 80
+        Dim textColumnWidth As Integer
+        textColumnWidth = 80
 
         'Locate and delete an existing tab control in main panel
         Dim tab As TabControl
@@ -888,12 +888,12 @@ NoDevices:
         tabNumber = 1
 
         Dim grid As DataGridView
-        Dim button2 As Button
+        Dim buttonLocalApply As Button
         Dim comboSrc As ComboBox
-        Dim lblType As Label
+        Dim labelCalibratorSource As Label
         Dim gridPanel As Panel
         Dim row_number As Integer
-        Dim column_number As Integer
+        Dim channel_number As Integer
         Dim width_value As Integer
         Dim columnWidth As Integer
         For Each instrument8248au As device8248AU In gDeviceCollection
@@ -905,7 +905,7 @@ NoDevices:
             Dim labelInstrumentName As Label
             Dim textboxInstrumentName As TextBox
             Dim labelResourceName As Label
-            Dim textboxResourceName As Label
+            Dim labelResourceNameValue As Label
 
             'Populate the new tab page with items
             tabNew.Text = "Slot " & instrument8248au.Slot.ToString
@@ -959,13 +959,13 @@ NoDevices:
             labelResourceName.Size = New Size(136, 13)
             labelResourceName.TabIndex = 3
             labelResourceName.Text = "Instrument Resource Name"
-            textboxResourceName = New Label
-            textboxResourceName.AutoSize = True
-            textboxResourceName.Location = New Point(481, 13)
-            textboxResourceName.Name = "Label6"
-            textboxResourceName.Size = New Size(93, 13)
-            textboxResourceName.TabIndex = 3
-            textboxResourceName.Text = instrument8248au.ResourceString
+            labelResourceNameValue = New Label
+            labelResourceNameValue.AutoSize = True
+            labelResourceNameValue.Location = New Point(481, 13)
+            labelResourceNameValue.Name = "Label6"
+            labelResourceNameValue.Size = New Size(93, 13)
+            labelResourceNameValue.TabIndex = 3
+            labelResourceNameValue.Text = instrument8248au.ResourceString
 
 
             labelModelNumber = New Label
@@ -974,44 +974,44 @@ NoDevices:
             labelModelNumber.Name = "Label3"
             labelModelNumber.Size = New Size(88, 13)
             labelModelNumber.Text = "Instrument Model"
-            Dim labelName As Label
-            labelName = New Label
-            labelName.AutoSize = True
-            labelName.Location = New Point(138, 13)
-            labelName.Name = "Label4"
-            labelName.Size = New Size(76, 13)
-            labelName.Text = instrument8248au.Model
+            Dim labelModelValue As Label
+            labelModelValue = New Label
+            labelModelValue.AutoSize = True
+            labelModelValue.Location = New Point(138, 13)
+            labelModelValue.Name = "Label4"
+            labelModelValue.Size = New Size(76, 13)
+            labelModelValue.Text = instrument8248au.Model
 
             'Device drop down objects
-            Dim comboType As ComboBox
-            comboType = New ComboBox
-            comboType.FormattingEnabled = True
-            comboType.Location = New Point(132, 57)
+            Dim comboCalibrator As ComboBox
+            comboCalibrator = New ComboBox
+            comboCalibrator.FormattingEnabled = True
+            comboCalibrator.Location = New Point(132, 57)
             ' The name CalibratorComboBox is looked up by the copy to device objects and by
             ' comboGlobalCal. DropDownList only allows choices from the list.
-            comboType.Name = "CalibratorComboBox"
-            comboType.DropDownStyle = ComboBoxStyle.DropDownList
-            comboType.MaxDropDownItems = instrument8248au.CalibratorSelections.Length
-            comboType.Size = New Size(93, 21)
+            comboCalibrator.Name = "CalibratorComboBox"
+            comboCalibrator.DropDownStyle = ComboBoxStyle.DropDownList
+            comboCalibrator.MaxDropDownItems = instrument8248au.CalibratorSelections.Length
+            comboCalibrator.Size = New Size(93, 21)
             Dim selection As String
             For Each selection In instrument8248au.CalibratorSelections
-                comboType.Items.Add(selection)
+                comboCalibrator.Items.Add(selection)
             Next
-            comboType.Text = instrument8248au.CalibratorSetting
-            ToolTip.SetToolTip(comboType, "Selects On-board Calibrator Setting")
-            Dim labelType As Label
-            labelType = New Label
-            labelType.AutoSize = True
-            labelType.Location = New Point(23, 60)
-            labelType.Name = "Label2"
-            labelType.Size = New Size(87, 13)
-            labelType.Text = "Calibrator Setting"
+            comboCalibrator.Text = instrument8248au.CalibratorSetting
+            ToolTip.SetToolTip(comboCalibrator, "Selects On-board Calibrator Setting")
+            Dim labelCalibrator As Label
+            labelCalibrator = New Label
+            labelCalibrator.AutoSize = True
+            labelCalibrator.Location = New Point(23, 60)
+            labelCalibrator.Name = "Label2"
+            labelCalibrator.Size = New Size(87, 13)
+            labelCalibrator.Text = "Calibrator Setting"
 
-            lblType = New Label
-            lblType.AutoSize = True
-            lblType.Location = New Point(23, 90)
-            lblType.Size = New Size(90, 13)
-            lblType.Text = "Calibrator Source"
+            labelCalibratorSource = New Label
+            labelCalibratorSource.AutoSize = True
+            labelCalibratorSource.Location = New Point(23, 90)
+            labelCalibratorSource.Size = New Size(90, 13)
+            labelCalibratorSource.Text = "Calibrator Source"
             comboSrc = New ComboBox
             comboSrc.FormattingEnabled = True
             comboSrc.Location = New Point(132, 87)
@@ -1026,28 +1026,28 @@ NoDevices:
             comboSrc.Text = instrument8248au.CalibratorSourceSetting
             ToolTip.SetToolTip(comboSrc, "Selects Source Of Calibration Voltage")
 
-            button2 = New Button
-            button2.AutoSize = True
-            button2.Location = New Point(400, 54)
-            button2.Size = New Size(40, 24)
-            button2.Text = "Apply"
+            buttonLocalApply = New Button
+            buttonLocalApply.AutoSize = True
+            buttonLocalApply.Location = New Point(400, 54)
+            buttonLocalApply.Size = New Size(40, 24)
+            buttonLocalApply.Text = "Apply"
             ' The name LocalApplyButton is looked up by EnableApplyButtons and
             ' DisableApplyButtons.
-            button2.Name = "LocalApplyButton"
-            ToolTip.SetToolTip(button2, "Apply Settings To Instrument")
-            AddHandler button2.Click, AddressOf ApplyButtonClickHandler
+            buttonLocalApply.Name = "LocalApplyButton"
+            ToolTip.SetToolTip(buttonLocalApply, "Apply Settings To Instrument")
+            AddHandler buttonLocalApply.Click, AddressOf ApplyButtonClickHandler
 
             'Add all of the controls to the global panel in 
             globalPanel.Controls.Add(labelInstrumentName)
             globalPanel.Controls.Add(textboxInstrumentName)
             globalPanel.Controls.Add(labelResourceName)
-            globalPanel.Controls.Add(textboxResourceName)
+            globalPanel.Controls.Add(labelResourceNameValue)
             globalPanel.Controls.Add(labelModelNumber)
-            globalPanel.Controls.Add(labelName)
-            globalPanel.Controls.Add(comboType)
-            globalPanel.Controls.Add(labelType)
-            globalPanel.Controls.Add(button2)
-            globalPanel.Controls.Add(lblType)
+            globalPanel.Controls.Add(labelModelValue)
+            globalPanel.Controls.Add(comboCalibrator)
+            globalPanel.Controls.Add(labelCalibrator)
+            globalPanel.Controls.Add(buttonLocalApply)
+            globalPanel.Controls.Add(labelCalibratorSource)
             globalPanel.Controls.Add(comboSrc)
 
             'First Turn off resizing the colume width when you set the size
@@ -1069,7 +1069,7 @@ NoDevices:
             ' Every handler finds a tab's grid by this name, and its column names ("Gain", "Mux"
             ' and so on) are used as cell keys everywhere.
             grid.Name = "channelGrid"
-            AddHandler grid.CurrentCellChanged, AddressOf GridClickEventHandler
+            AddHandler grid.CurrentCellChanged, AddressOf GridCurrentCellChangedEventHandler
             AddHandler grid.CellEndEdit, AddressOf GridCellEditEndEventHandler
             AddHandler grid.CellValueChanged, AddressOf GridCellValueChangedEventHandler
             AddHandler grid.EditingControlShowing, AddressOf GridEditingControlShowingEventHandler
@@ -1203,9 +1203,8 @@ NoDevices:
             columnExcType.ContextMenuStrip = contextMenuExcType
 
             columnExcValue.HeaderText = "Excitation " & vbCrLf & "Value"
-            ' panelLayoutY_size (80) is used here only as a fixed width for this free-text column
-            ' and the balance column.
-            columnExcValue.Width = panelLayoutY_size
+            ' This free-text column and the balance column get the fixed textColumnWidth (80).
+            columnExcValue.Width = textColumnWidth
 
             columnSense.HeaderText = "Excitation " & vbCrLf & "Sense"
 
@@ -1232,7 +1231,7 @@ NoDevices:
             columnCompleted.ContextMenuStrip = contextMenuCompletion
 
             columnBalance.HeaderText = "Bridge" & vbCrLf & "Balance Value"
-            columnBalance.Width = panelLayoutY_size
+            columnBalance.Width = textColumnWidth
 
             columnShunt.HeaderText = "Shunt" & vbCrLf & "Polarity"
             width_value = (TextRenderer.MeasureText("Polarity", New System.Drawing.Font("Microsoft Sans Serif", 8.0!))).Width
@@ -1274,22 +1273,22 @@ NoDevices:
             grid.RowCount = instrument8248au.ChannelCollection.Count
             ' Rows are filled in channel collection order, so row r always shows
             ' ChannelCollection(r). CopyUserInterfaceSettingsToDevices relies on the same mapping.
-            For column_number = 1 To instrument8248au.ChannelCollection.Count
-                row_number = column_number - 1
-                grid.Item("Number", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).PhysicalChannelNumber.ToString
-                grid.Item("Name", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).Name
-                grid.Item("Gain", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).Gain
-                grid.Item("Mux", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).InputMux
-                grid.Item("Filter", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).Filter
-                grid.Item("ExcType", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).ExcitationType
+            For channel_number = 1 To instrument8248au.ChannelCollection.Count
+                row_number = channel_number - 1
+                grid.Item("Number", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).PhysicalChannelNumber.ToString
+                grid.Item("Name", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).Name
+                grid.Item("Gain", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).Gain
+                grid.Item("Mux", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).InputMux
+                grid.Item("Filter", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).Filter
+                grid.Item("ExcType", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).ExcitationType
                 ' "F6" always shows six decimals, for example 0.05 becomes "0.050000" and 5
                 ' becomes "5.000000", in the current culture's format.
-                grid.Item("ExcValue", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).ExcitationSetting.ToString("F6")
-                grid.Item("Sense", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).ExcitationSense
-                grid.Item("Completion", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).BridgeCompletion
-                grid.Item("Balance", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).BridgeBalanceSetting.ToString
-                grid.Item("Shunt", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).ShuntCalibration
-                grid.Item("Buffer", row_number).Value = instrument8248au.ChannelCollection(column_number - 1).BufferedOutSelect
+                grid.Item("ExcValue", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).ExcitationSetting.ToString("F6")
+                grid.Item("Sense", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).ExcitationSense
+                grid.Item("Completion", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).BridgeCompletion
+                grid.Item("Balance", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).BridgeBalanceSetting.ToString
+                grid.Item("Shunt", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).ShuntCalibration
+                grid.Item("Buffer", row_number).Value = instrument8248au.ChannelCollection(channel_number - 1).BufferedOutSelect
             Next
             gridPanel.Controls.Add(grid)
 
@@ -1387,9 +1386,9 @@ InsertedTab:
         'Check for duplicate slots
         Dim grid As DataGridView
         Dim channelIndex As Integer
-        Dim distanceValue As Double
+        Dim excitationValue As Double
         Dim sValue As String
-        Dim buffer As String
+        Dim balance As String
         Dim okValue As Boolean
         Dim tabPage1 As TabPage
         Dim instrument1 As String
@@ -1460,7 +1459,7 @@ InsertedTab:
                 ' Double.TryParse uses the current culture, the same culture that formatted the
                 ' value with "F6". In a comma-decimal culture "0,050000" parses. An empty or
                 ' Nothing cell fails and produces the illegal-characters message.
-                okValue = Double.TryParse(sValue, distanceValue)
+                okValue = Double.TryParse(sValue, excitationValue)
                 If (okValue = False) Then
                     MessageBox.Show("Error in Excitation value for Slot " & slot_value.ToString & " Channel " & channelIndex.ToString & vbCrLf & "Illegal characters in value" & vbCrLf & "Please correct before continuing", "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Function
@@ -1469,14 +1468,14 @@ InsertedTab:
                     ' Current excitation is in amps, inclusive 0 to 0.05. For example 0.05 passes
                     ' and 0.0501 fails. Only the exact texts "Current" and "Voltage" get a range
                     ' check; any other type only has to parse.
-                    If (distanceValue < 0 Or distanceValue > 0.05) Then
+                    If (excitationValue < 0 Or excitationValue > 0.05) Then
                         MessageBox.Show("Error in Excitation value for Slot " & slot_value.ToString & " Channel " & channelIndex.ToString & vbCrLf & "Maximum setting for current excitation is 50 milliamps (.050)" & vbCrLf & "Minimum setting for current excitation is 0.0 milliamps" & vbCrLf & "Please correct before continuing", "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Function
                     End If
                 ElseIf (exType = "Voltage") Then
                     ' Voltage excitation is inclusive 0 to 10. For example 10.0 passes and
                     ' 10.000001 fails.
-                    If (distanceValue > 10) Or (distanceValue < 0) Then
+                    If (excitationValue > 10) Or (excitationValue < 0) Then
                         MessageBox.Show("Error in Excitation value for Slot " & slot_value.ToString & " Channel " & channelIndex.ToString & vbCrLf & "Maximum setting for voltage excitation is + 10 volts" & vbCrLf & "Minimum setting for voltage excitation is 0.0 volts" & vbCrLf & "Please correct before continuing", "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Function
                     End If
@@ -1484,10 +1483,10 @@ InsertedTab:
 
                 'Check for bridge balance settings
                 Dim integerValue As Integer
-                buffer = grid.Item("Balance", channelIndex - 1).Value
+                balance = grid.Item("Balance", channelIndex - 1).Value
                 ' Integer.TryParse rejects a fraction such as "12.5" and an empty cell, but
                 ' accepts surrounding spaces such as " 12 ".
-                okValue = Integer.TryParse(buffer, integerValue)
+                okValue = Integer.TryParse(balance, integerValue)
                 If (okValue = False) Then
                     MessageBox.Show("Error in Brige Balance value for Slot " & slot_value.ToString & " Channel " & channelIndex.ToString & vbCrLf & "Illegal characters in value" & vbCrLf & "Value must be an integer from 0 to 4095" & vbCrLf & "Please correct before continuing", "Configuration Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Function
@@ -1514,48 +1513,48 @@ InsertedTab:
         'Copy the user inteface settings to the device objects
         Dim grid As DataGridView
         Dim correctInstrument As Integer
-        For Each selectedTab As TabPage In gTabControl.TabPages
-            grid = selectedTab.Controls.Find("channelGrid", True)(0)
+        For Each singleTab As TabPage In gTabControl.TabPages
+            grid = singleTab.Controls.Find("channelGrid", True)(0)
             correctInstrument = 0
             ' Finds the device whose Slot equals the tab's Tag, counting its position in the
             ' collection. If slots repeat, the first match wins. Every tab must have a device with
             ' its slot, or the index below ends up equal to Count.
             For Each singleDevice As device8248AU In gDeviceCollection
-                If (singleDevice.Slot = Val(selectedTab.Tag)) Then
+                If (singleDevice.Slot = Val(singleTab.Tag)) Then
                     Exit For
                 Else
                     correctInstrument = correctInstrument + 1
                 End If
             Next
             Dim single8248AU As device8248AU = gDeviceCollection(correctInstrument)
-            For selectedInstrument = 1 To single8248AU.ChannelCollection.Count
+            For channelNumber = 1 To single8248AU.ChannelCollection.Count
                 Dim index As Integer
-                index = selectedInstrument - 1
+                index = channelNumber - 1
                 ' Row i of the grid holds channel i, the same order CreateUserInterface filled it
                 ' in. Cell values are strings and are converted by the property setters.
-                single8248AU.ChannelCollection(selectedInstrument - 1).Name = grid.Item("Name", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).Gain = grid.Item("Gain", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).InputMux = grid.Item("Mux", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).Filter = grid.Item("Filter", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).ExcitationType = grid.Item("ExcType", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).ExcitationSetting = grid.Item("ExcValue", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).ExcitationSense = grid.Item("Sense", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).BridgeCompletion = grid.Item("Completion", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).BridgeBalanceSetting = grid.Item("Balance", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).ShuntCalibration = grid.Item("Shunt", index).Value
-                single8248AU.ChannelCollection(selectedInstrument - 1).BufferedOutSelect = grid.Item("Buffer", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).Name = grid.Item("Name", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).Gain = grid.Item("Gain", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).InputMux = grid.Item("Mux", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).Filter = grid.Item("Filter", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).ExcitationType = grid.Item("ExcType", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).ExcitationSetting = grid.Item("ExcValue", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).ExcitationSense = grid.Item("Sense", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).BridgeCompletion = grid.Item("Completion", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).BridgeBalanceSetting = grid.Item("Balance", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).ShuntCalibration = grid.Item("Shunt", index).Value
+                single8248AU.ChannelCollection(channelNumber - 1).BufferedOutSelect = grid.Item("Buffer", index).Value
             Next
             'Read and record the calibrator settings
-            Dim ComboBox_01 As ComboBox
-            Dim ComboBox_02 As ComboBox
+            Dim calibratorCombo As ComboBox
+            Dim calibratorSourceCombo As ComboBox
             Dim nameBox As TextBox
             ' These lookups depend on the control names given in CreateUserInterface. Renaming a
             ' control there breaks every Find that uses the name.
-            ComboBox_01 = selectedTab.Controls.Find("CalibratorComboBox", True)(0)
-            single8248AU.CalibratorSetting = ComboBox_01.Text
-            ComboBox_02 = selectedTab.Controls.Find("CalibratorSourceComboBox", True)(0)
-            single8248AU.CalibratorSourceSetting = ComboBox_02.Text
-            nameBox = selectedTab.Controls.Find("InstrumentNameTextbox", True)(0)
+            calibratorCombo = singleTab.Controls.Find("CalibratorComboBox", True)(0)
+            single8248AU.CalibratorSetting = calibratorCombo.Text
+            calibratorSourceCombo = singleTab.Controls.Find("CalibratorSourceComboBox", True)(0)
+            single8248AU.CalibratorSourceSetting = calibratorSourceCombo.Text
+            nameBox = singleTab.Controls.Find("InstrumentNameTextbox", True)(0)
             single8248AU.Name = nameBox.Text
             correctInstrument = correctInstrument + 1
         Next
@@ -1664,7 +1663,7 @@ InsertedTab:
         ' DeviceList was declared with upper bound 32, which in Visual Basic gives 33 elements (0
         ' to 32). The native call is told the size is 32, so one spare element is never filled.
         Dim DeviceListSize As Int16
-        Dim half_bridge As device8248AU
+        Dim hardwareDevice As device8248AU
         Dim errorStatus As Integer
         Dim row_number As Integer
         Dim slot As UInt16
@@ -1672,7 +1671,7 @@ InsertedTab:
         DeviceListSize = 32
         numberOfInstruments = 0
         Dim excep As Exception
-        Dim buffer2 As UInt16
+        Dim chassis As UInt16
         Dim buffer1() As Byte
         Dim InstName As String
         ReDim buffer1(1000)
@@ -1692,39 +1691,39 @@ InsertedTab:
         ' If the connect call threw, numberOfInstruments stays at 0 unless the call had already
         ' written it, and nothing is added.
         For row_number = 1 To numberOfInstruments
-            half_bridge = New device8248AU
+            hardwareDevice = New device8248AU
             ' The loop count is only a placeholder slot. Outside demo mode it is replaced below by
             ' the slot the hardware reports.
-            half_bridge.Slot = row_number
-            half_bridge.ResourceString() = ""
-            half_bridge.Model() = "8248AU"
-            half_bridge.Chassis() = "0"
+            hardwareDevice.Slot = row_number
+            hardwareDevice.ResourceString() = ""
+            hardwareDevice.Model() = "8248AU"
+            hardwareDevice.Chassis() = "0"
             If (gDemoMode = False) Then
-                half_bridge.Session = DeviceList(row_number - 1)
+                hardwareDevice.Session = DeviceList(row_number - 1)
 
                 Dim resourceString As Object
                 resourceString = Nothing
                 ' The native call writes the resource string into this buffer, which has capacity
                 ' 2048.
                 Dim _resourceStringValue As New System.Text.StringBuilder(2048)
-                errorStatus = pr8248_getResourceString(half_bridge.Session, _resourceStringValue)
+                errorStatus = pr8248_getResourceString(hardwareDevice.Session, _resourceStringValue)
                 InstName = _resourceStringValue.ToString
-                half_bridge.ResourceString = InstName
-                errorStatus = pr8248_getChassisNumber(half_bridge.Session, buffer2)
-                half_bridge.Chassis = buffer2
+                hardwareDevice.ResourceString = InstName
+                errorStatus = pr8248_getChassisNumber(hardwareDevice.Session, chassis)
+                hardwareDevice.Chassis = chassis
 
-                errorStatus = pr8248_getSlotNumber(half_bridge.Session, slot)
-                half_bridge.Slot = slot
+                errorStatus = pr8248_getSlotNumber(hardwareDevice.Session, slot)
+                hardwareDevice.Slot = slot
                 ' Names default to "Instrument <slot>". The duplicate-name check needs names to
                 ' differ, and slots in one chassis differ.
-                half_bridge.Name = "Instrument " & slot.ToString
+                hardwareDevice.Name = "Instrument " & slot.ToString
                 ' The session is closed right after its resource string, chassis and slot are
                 ' read. Every device in a collection built here must be reopened with
                 ' OpenDeviceByResourceString before any call that needs a live session.
-                errorStatus = pr8248_close(half_bridge.Session)
+                errorStatus = pr8248_close(hardwareDevice.Session)
             End If
-            half_bridge.DemoMode = False
-            currentHardwareConfiguration.Add(half_bridge)
+            hardwareDevice.DemoMode = False
+            currentHardwareConfiguration.Add(hardwareDevice)
         Next
     End Sub
     Private Sub EnableApplyButtons()

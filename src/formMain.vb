@@ -14,8 +14,6 @@ Public Class formMain
     ''' </summary>
     Dim gActiveConfiguration As Boolean = False
 
-    'gGrid is used to store a reference to the current channel grid as the user selects tabs
-    Dim gGrid As DataGridView
     Dim gDemoMode As Boolean = False
     Dim gHardwareMatchesConfiguration As Boolean = False
 
@@ -40,7 +38,6 @@ Public Class formMain
         'Get a new set of devices and populates the tabs
         Dim newDeviceCollection As New deviceCollection8248AU
         Dim result As Boolean
-        Dim numberOfInstruments As Integer
 
         newDeviceCollection.Clear()
         GetCurrentHardwareConfiguration(newDeviceCollection)
@@ -65,7 +62,6 @@ Public Class formMain
             Next
 
             'Read the configuration
-            numberOfInstruments = newDeviceCollection.Count
             ' gDeviceCollection must be replaced before CreateUserInterface, which builds the tabs
             ' from it. EnableApplyButtons must come after, because it looks up the apply button
             ' inside each new tab.
@@ -282,20 +278,9 @@ Public Class formMain
     End Sub
 
     Private Sub contextMenuGain_Closing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosingEventArgs) Handles contextMenuGain.Closing
-        Dim StrIn As Integer = 1
-        Dim tsc As ContextMenuStrip
-        tsc = sender
-        Dim t As String
-        t = e.CloseReason
-        If (e.Cancel) Then
-            StrIn = 1
-        Else
-            StrIn = 1
-        End If
     End Sub
     Private Sub contextMenuGain_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuGain.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -313,9 +298,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Gain", row).Value = item
-            If (grid.Item("Gain", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         ' Ending the edit and clearing CurrentCell stops an open combo editor from keeping its old
         ' value on screen over the value just written.
@@ -360,7 +342,6 @@ Public Class formMain
 
     Private Sub contextMenuMux_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuMux.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -375,16 +356,12 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Mux", row).Value = item
-            If (grid.Item("Mux", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
     End Sub
     Private Sub contextMenuFilter_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuFilter.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -399,9 +376,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Filter", row).Value = item
-            If (grid.Item("Filter", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -409,7 +383,6 @@ Public Class formMain
 
     Private Sub contextMenuExcType_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuExcType.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -424,9 +397,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("ExcType", row).Value = item
-            If (grid.Item("ExcType", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -434,7 +404,6 @@ Public Class formMain
 
     Private Sub contextMenuSense_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuSense.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -449,9 +418,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Sense", row).Value = item
-            If (grid.Item("Sense", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -459,7 +425,6 @@ Public Class formMain
 
     Private Sub contextMenuCompletion_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuCompletion.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -474,9 +439,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Completion", row).Value = item
-            If (grid.Item("Completion", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -484,7 +446,6 @@ Public Class formMain
 
     Private Sub contextMenuBuffer_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuBuffer.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -499,9 +460,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Buffer", row).Value = item
-            If (grid.Item("Buffer", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -509,7 +467,6 @@ Public Class formMain
     End Sub
     Private Sub contextMenuShunt_ItemClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles contextMenuShunt.ItemClicked
         Dim item As String = e.ClickedItem.Text
-        Dim value As Integer
         Dim grid As DataGridView
         Dim currentTab As TabPage
         currentTab = gTabControl.SelectedTab
@@ -524,9 +481,6 @@ Public Class formMain
         For Each indexingCell In selection
             row = indexingCell.RowIndex
             grid.Item("Shunt", row).Value = item
-            If (grid.Item("Shunt", row).IsInEditMode = True) Then
-                value = 1
-            End If
         Next
         grid.EndEdit()              'This change the current edit control to not edit
         grid.CurrentCell = Nothing  'This changes the focus off the current cell
@@ -534,18 +488,12 @@ Public Class formMain
     End Sub
 
     Private Sub GridCurrentCellChangedEventHandler(ByVal sender As Object, ByVal e As EventArgs)
-        Dim valuStr As Integer
-        valuStr = 1
     End Sub
 
     Private Sub GridCellValueChangedEventHandler(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        Dim valuStr As Integer
-        valuStr = 1
     End Sub
 
     Private Sub GridCellEditEndEventHandler(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        Dim valuStr As Integer
-        valuStr = 1
     End Sub
 
     Private Sub buttonApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonApply.Click
@@ -564,8 +512,6 @@ Public Class formMain
     End Sub
     Private Sub ComboBox_SelectionChangeCommitted(ByVal sender As Object, ByVal e As EventArgs)
         'Combobox has changed
-        Dim valuStr As Integer
-        valuStr = 1
     End Sub
     Private Sub ApplyButtonClickHandler(ByVal sender As Object, ByVal e As EventArgs)
         Dim result As Boolean
@@ -575,8 +521,7 @@ Public Class formMain
             CopyUserInterfaceSettingsToDevices()
             'Apply the Device Object settings of the selected tab to the hardware
             Dim correctInstrument As Integer
-            Dim activeTabIndex As Integer
-            Dim selectedTab As Object
+            Dim selectedTab As TabPage
             selectedTab = gTabControl.SelectedTab
             correctInstrument = 0
             For Each singleDevice As device8248AU In gDeviceCollection
@@ -588,7 +533,6 @@ Public Class formMain
                     correctInstrument = correctInstrument + 1
                 End If
             Next
-            activeTabIndex = gTabControl.SelectedIndex
             Dim single8248AU As device8248AU = gDeviceCollection(correctInstrument)
             single8248AU.SetSettingsToHardware()
         End If
@@ -605,7 +549,6 @@ Public Class formMain
 
         'Check to see if already have an active configuration, if so need to close all
         Dim getNewConfig As Boolean
-        Dim instrumentMerge As Boolean = False
         Dim device1 As device8248AU
         Dim configChassis As Integer
         Dim device2 As device8248AU
@@ -628,7 +571,6 @@ Public Class formMain
         'Allow the user to read new system configurations
         Dim dlg As System.Windows.Forms.OpenFileDialog
         Dim configDirectory As String
-        Dim configStatus As Boolean
 
         dlg = New System.Windows.Forms.OpenFileDialog
         failureMessage = ""
@@ -656,7 +598,7 @@ Public Class formMain
 
 
             Dim configFileCollection As New deviceCollection8248AU
-            configStatus = configFileCollection.ReadConfiguration(filename)
+            configFileCollection.ReadConfiguration(filename)
 
             'Get the currently connected hardware
             Dim currentHardwareCollection As New deviceCollection8248AU
@@ -823,7 +765,6 @@ AlreadyAdded:
             Exit Sub
         End If
         gActiveConfiguration = True
-        configStatus = configStatus
         Exit Sub
 NoDevices:
         'Nothing to show, so the configuration on screen stays
@@ -883,9 +824,6 @@ NoDevices:
         gTabControl.Dock = DockStyle.Fill
         gTabControl.Name = "MainTabControl"
         panelMain.Controls.Add(gTabControl)
-
-        Dim tabNumber As Integer
-        tabNumber = 1
 
         Dim grid As DataGridView
         Dim buttonLocalApply As Button
@@ -1653,10 +1591,6 @@ InsertedTab:
     Private Sub GetCurrentHardwareConfiguration(ByRef currentHardwareConfiguration As deviceCollection8248AU)
         'Connects to live hardware by the SIC and sets the deviceCollection to 
         'the correct locations.
-        Dim miscWidth As Integer
-        miscWidth = 25
-        Dim panelLayoutY_size As Integer
-        panelLayoutY_size = 80
 
         'Autoconnect to all available 8248AU device
         Dim DeviceList(32) As Integer
@@ -1672,9 +1606,6 @@ InsertedTab:
         numberOfInstruments = 0
         Dim excep As Exception
         Dim chassis As UInt16
-        Dim buffer1() As Byte
-        Dim InstName As String
-        ReDim buffer1(1000)
         gDemoMode = False
         Try
             errorStatus = pr8248_autoConnectToAll(DeviceList, _
@@ -1701,14 +1632,11 @@ InsertedTab:
             If (gDemoMode = False) Then
                 hardwareDevice.Session = DeviceList(row_number - 1)
 
-                Dim resourceString As Object
-                resourceString = Nothing
                 ' The native call writes the resource string into this buffer, which has capacity
                 ' 2048.
-                Dim _resourceStringValue As New System.Text.StringBuilder(2048)
-                errorStatus = pr8248_getResourceString(hardwareDevice.Session, _resourceStringValue)
-                InstName = _resourceStringValue.ToString
-                hardwareDevice.ResourceString = InstName
+                Dim resourceString As New System.Text.StringBuilder(2048)
+                errorStatus = pr8248_getResourceString(hardwareDevice.Session, resourceString)
+                hardwareDevice.ResourceString = resourceString.ToString
                 errorStatus = pr8248_getChassisNumber(hardwareDevice.Session, chassis)
                 hardwareDevice.Chassis = chassis
 

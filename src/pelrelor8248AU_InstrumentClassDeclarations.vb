@@ -45,7 +45,7 @@ Public Class device8248AU
 
     Private gCalibratorSourceSelections() As String
     Private gCalibratorSourceSettings() As UInt16
-    Private gCalibratorSourceSettingDefaultIndex
+    Private gCalibratorSourceSettingDefaultIndex As Integer
 
 
     Public Sub New()
@@ -523,11 +523,9 @@ Public Class deviceCollection8248AU
     Public Function ReadConfiguration(ByVal configurationFileName As String) As Boolean
         Dim amplifierNodes As XmlNodeList
         Dim channelNodes As XmlNodeList
-        Dim amplifierCntr As Integer
         Dim channelCntr As Integer
         Dim doc As New XmlDocument
         Dim parent As XmlNode
-        Dim node As XmlNode
         Dim version As String
 
         Try
@@ -544,8 +542,6 @@ Public Class deviceCollection8248AU
 
             'read all amplifier nodes and loop through
             amplifierNodes = doc.SelectNodes("//Pelrelor8248AUConfiguration/Amplifier")
-            'should be a simple for loop 
-            amplifierCntr = 0
             Dim amplifierNode As XmlNode
             ' Amplifiers are appended to whatever this collection already holds; the list is
             ' not cleared first. A missing element leaves that property at its constructor
